@@ -10,9 +10,7 @@ Module Helpers
 
     ''' <summary>Empties the tests' own registry and the browser log, then stores the given values.</summary>
     Public Sub Fresh(ByVal ParamArray NamesAndValues() As String)
-        If Environment.GetEnvironmentVariable("MONO_REGISTRY_PATH") Is Nothing Then
-            Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Path.GetTempPath(), "unikode-tests-registry"))
-        End If
+        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Path.GetTempPath(), "unikode-tests-registry"))
         Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\solmeza", False)
         For i As Integer = 0 To NamesAndValues.Length - 1 Step 2
             Registre.RegValue_Set(RegRoot.HKLM, SettingsKey, NamesAndValues(i), NamesAndValues(i + 1))
