@@ -20,10 +20,10 @@ Public Class MainForm
     Const VK_CONTROL = &H11
     Const VK_V = &H56
     Const KEYEVENTF_KEYUP = &H2    ' Release key.
-    Private Declare Function BringWindowToTop Lib "user32" (ByVal hWnd As Long) As Long
+    Private Declare Function BringWindowToTop Lib "user32" (ByVal hWnd As Int32) As Int32
     Private Declare Function GetForegroundWindow Lib "user32" Alias "GetForegroundWindow" () As Int32
     Private Declare Function SetForegroundWindow Lib "user32" Alias "SetForegroundWindow" (ByVal hWnd As Int32) As Int32
-    Public Declare Function keybd_event Lib "user32" (ByVal bVk As Byte, ByVal bScan As Byte, ByVal dwFlags As Long, ByVal dwExtraInfo As Long) As Long
+    Public Declare Function keybd_event Lib "user32" (ByVal bVk As Byte, ByVal bScan As Byte, ByVal dwFlags As Int32, ByVal dwExtraInfo As Int32) As Int32
 
     Public Sub New()
         MyBase.New()

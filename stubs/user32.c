@@ -10,9 +10,9 @@ int32_t GetForegroundWindow(void) { return foreground; }
 
 int32_t SetForegroundWindow(int32_t hWnd) { foreground = hWnd; return 1; }
 
-int64_t BringWindowToTop(int64_t hWnd) { foreground = (int32_t)hWnd; return 1; }
+int32_t BringWindowToTop(int32_t hWnd) { foreground = hWnd; return 1; }
 
-int64_t keybd_event(uint8_t bVk, uint8_t bScan, int64_t dwFlags, int64_t dwExtraInfo) {
+int32_t keybd_event(uint8_t bVk, uint8_t bScan, int32_t dwFlags, int32_t dwExtraInfo) {
     fprintf(stderr, "keybd_event: key 0x%02X %s\n", bVk, (dwFlags & 2) ? "up" : "down");
     fflush(stderr);
     return 0;
