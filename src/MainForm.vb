@@ -55,7 +55,7 @@ Public Class MainForm
         MyBase.WndProc(m)
     End Sub
 
-    Private Sub uiLblInternet_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles uiLblVersion.LinkClicked
+    Private Sub uiLblVersion_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles uiLblVersion.LinkClicked
         Process.Start("iexplore.exe", "http://vendor.example/russia/index.html")
     End Sub
 
