@@ -1,4 +1,4 @@
-''' <summary>Jobs 3 to 7: the letter keys, MainForm's own keys, hover input and Capslock.</summary>
+''' <summary>The letter keys, MainForm's own keys, hover input and Capslock.</summary>
 Public Class KeyTests
     <Fact>
     Public Sub SendMode_ClickedLetterGoesToSendKeysInTheCaseOfCapslock()

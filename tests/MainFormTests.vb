@@ -1,6 +1,6 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-''' <summary>Jobs 1, 2 and 8 to 10: the start, the first run, Setup, the links and the focus hand-back.</summary>
+''' <summary>The start, the first run, Setup, the links and the focus hand-back.</summary>
 Public Class MainFormTests
     Private Declare Function GetForegroundWindow Lib "user32" () As Int32
     Private Declare Function SetForegroundWindow Lib "user32" (ByVal hWnd As Int32) As Int32
